@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="DoctorWiseCallIndication.aspx.vb" Inherits="OP_DoctorWiseCallIndication" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="DoctorWiseCallIndication.aspx.vb" Inherits="OP_DoctorWiseCallIndication" %>
 
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
