@@ -12,6 +12,7 @@
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" type="text/css" />
     <link href="../CSS/jquery-DT-pagination.css" rel="stylesheet" type="text/css" />
      <script src="../Script/jquery-1.9.1.js" type="text/javascript"></script>
+     <script src="../Script/DoctorWiseCallIndication.js" type="text/javascript"></script>
       <script type="text/javascript">
           $(document).ready(function () {
               var hoCode = '<%= Session("HoCode") %>';
