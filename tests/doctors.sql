@@ -1,0 +1,1 @@
+INSERT IGNORE INTO DOCTOR_MASTER (DO_CODE, DO_NAME) VALUES ('TEST01', 'Test Doctor One'), ('TEST02', 'Test Doctor Two');
