@@ -74,8 +74,8 @@ Public Class OP_DoctorWiseCallIndication
 
                         dto.DOD_DATE = dod
                         dto.DO_CODE = doc
-                        ' If either session value is missing, ToString throws and the catch only
-                        ' logs it, so no message is shown.
+                        ' If either session value is missing, ToString throws and the catch logs it
+                        ' and shows the failure.
                         dto.MH_CODE = Session("HoCode").ToString
                         dto.US_CODE = Session("UserCode").ToString
                         ' The cancel flag is stored as "Y" or "N", never empty.
@@ -100,6 +100,7 @@ Public Class OP_DoctorWiseCallIndication
 
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            RunScript("ShowError('Info','Failed to Save');")
 
         End Try
 
